@@ -4,20 +4,18 @@
 Friend Class Sensor
 
     Private Shared Level As Single
-    Private Shared ReadOnly Reader As Threading.Thread = StartReader()
 
-    Private Shared Function StartReader() As Threading.Thread
-        Dim t As New Threading.Thread(Sub()
-                                          Dim s As String = Console.ReadLine()
-                                          Do While s IsNot Nothing
-                                              Level = Val_Single(s)
-                                              s = Console.ReadLine()
-                                          Loop
-                                      End Sub)
-        t.IsBackground = True
-        t.Start()
-        Return t
-    End Function
+    Shared Sub New()
+        Dim reader As New Threading.Thread(Sub()
+                                               Dim s As String = Console.ReadLine()
+                                               Do While s IsNot Nothing
+                                                   Level = Val_Single(s)
+                                                   s = Console.ReadLine()
+                                               Loop
+                                           End Sub)
+        reader.IsBackground = True
+        reader.Start()
+    End Sub
 
     Friend Shared Function ReadValue() As Single
         Return Level
