@@ -3,7 +3,7 @@ Module SaveLoad
     Friend EventsAreEnabled As Boolean
     Friend GCI As System.Globalization.CultureInfo
 
-#Region "  AppTitleAndVersion, GetExtension, GetExtension, FileExists, FolderExists"
+#Region "  AppTitleAndVersion, GetExtension, RemoveExtension, FileExists, FolderExists"
     Friend Function AppTitleAndVersion(Optional ByVal Title As String = "") As String
         If Title = "" Then Title = Replace(My.Application.Info.AssemblyName, "_", " ")
         ' Only the major and minor version numbers are shown.
