@@ -139,8 +139,7 @@ Module SaveLoad
 
 #Region "  Save Load INI"
     Private Function AssemblyName() As String
-        Dim s As String = System.Reflection.Assembly.GetExecutingAssembly.GetName().Name
-        Return s
+        Return System.Reflection.Assembly.GetExecutingAssembly.GetName().Name
     End Function
 
     Friend Sub Save_INI()
